@@ -49,7 +49,7 @@ Partial Public Class Form3
         ' Text containing x_k_ in either case is also reduced to an empty literal.
         If stooltip.IndexOf("x_k_") >= 0 Or stooltip.IndexOf("X_K_") >= 0 Then stooltip = Chr(34) + Chr(34)
         ToolTip1.SetToolTip(listboxes(ls), stooltip)
-        x += 1
+        ls += 1
     End Sub
     Private Sub Add_to_combo_array(ByVal objparent As String, _
                                   ByVal sname As String, _

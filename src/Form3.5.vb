@@ -175,7 +175,7 @@ Partial Public Class Form3
             Exit Sub
         End If
         Dim ix As Integer = 0
-        ix = Me.myfilename.LastIndexOf("\")
+        ix = Me.myfilename.LastIndexOf(Path.DirectorySeparatorChar)
         cnv_pathds = Me.myfilename.Substring(0, ix - 1)
     End Sub
 
@@ -301,6 +301,25 @@ Partial Public Class Form3
 
         MsgBox("Done", MsgBoxStyle.Information, "Conversion")
         ' Reset so the next batch starts hidden at zero.
+        Me.ProgressBar1.Visible = False
+        Me.ProgressBar1.Value = 0
+
+    End Sub
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+
+        ' Converts the screen of TextBox1 into the folder chosen with Button4.
+        Dim isRep As Boolean
+        Try
+            Convert(isRep)
+        Catch myex As Exception
+            Me.write_error(myex.Message)
+        End Try
+
+        If isRep Then
+            Me.ProgressBar1.Value = 100
+            MsgBox("Done", MsgBoxStyle.Information, "Conversion")
+        End If
         Me.ProgressBar1.Visible = False
         Me.ProgressBar1.Value = 0
 

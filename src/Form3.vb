@@ -54,12 +54,12 @@ Partial Public Class Form3
         Dim myPosition2 As Integer = 0
         Dim mydirectory As String
         myPosiion = myfilename.ToLower.IndexOf(".scx")
-        myPosition2 = myfilename.LastIndexOf("\")
+        myPosition2 = myfilename.LastIndexOf(Path.DirectorySeparatorChar)
 
         mydirectory = myfilename.Substring(0, myPosition2).Trim
-        ' Keeps the text between the last backslash and ".scx": for "C:\screens\cust-edit.scx"
-        ' that is 10 and 20, giving "cust-edit" (length 20 - 10 - 1 = 9). The path must contain
-        ' both, or Substring throws.
+        ' Keeps the text between the last directory separator and ".scx": for
+        ' "C:\screens\cust-edit.scx" that is 10 and 20, giving "cust-edit" (length 20 - 10 - 1 = 9).
+        ' The path must contain both, or Substring throws.
         myfilename = myfilename.Substring(myPosition2 + 1, myPosiion - myPosition2 - 1).Trim
         vbfilename = pathds & "\" & myfilename & ".vb"
         ' "cust-edit" becomes "cust_edit", since a hyphen cannot appear in a Visual Basic name.
@@ -401,6 +401,120 @@ prep_files:
 
         Next cont
 
+    End Sub
+
+    ''' <summary>
+    ''' Empties the form's values, sets every counter to 0 and sizes every array with room for the
+    ''' rows of a screen, so each screen of a batch starts clean.
+    ''' </summary>
+    Private Sub reset_values()
+        Const max_rows As Integer = 999
+        frm_name = ""
+        frm_caption = ""
+        frm_width = ""
+        frm_height = ""
+        frm_backcolor = ""
+        cc = 0 : iwrg = 0 : l = 0 : x = 0 : g = 0 : h = 0 : n = 0 : gp = 0
+        pic = 0 : rd = 0 : spn = 0 : c = 0 : p = 0 : ls = 0 : d = 0
+        ReDim Controls_Pages(max_rows, 5)
+        ReDim Arr_undefined_texts(max_rows, 1)
+        ReDim TabPageNames(max_rows, 2)
+        ReDim Pages(max_rows)
+        ReDim labels(max_rows)
+        ReDim texts(max_rows)
+        ReDim radios(max_rows)
+        ReDim spinners(max_rows)
+        ReDim combos(max_rows)
+        ReDim Cmds(max_rows)
+        ReDim checks(max_rows)
+        ReDim listboxes(max_rows)
+        ReDim TabControls(max_rows)
+        ReDim Picts(max_rows)
+        ReDim panels(max_rows)
+        ReDim grpboxes(max_rows)
+        ReDim DataGrids(max_rows)
+    End Sub
+
+    ''' <summary>
+    ''' Reads the "Name = value" lines of one control's PROPERTIES and hands the control to the
+    ''' Add_to_ routine of its base class. Members written inside their owner's PROPERTIES
+    ''' ("Page1.Caption", "Option1.Left") are the pages of a page frame and the buttons of an
+    ''' option group. Caption and ToolTipText stay as written, since they are pasted as Visual
+    ''' Basic expressions; FontName and Picture lose their quotes.
+    ''' </summary>
+    Private Sub set_object_properties(ByVal sname As String, ByVal sclass As String, ByVal sbaseclass As String, ByVal sprops As String, ByVal objparent As String)
+        If sname = "" Then Exit Sub
+        Dim props As New Dictionary(Of String, String)
+        Dim members As New List(Of String)
+        For Each line As String In sprops.Split(vbCr)
+            line = line.Trim(vbLf, " "c)
+            Dim pos As Integer = line.IndexOf("=")
+            If pos > 0 Then
+                Dim key As String = line.Substring(0, pos).Trim.ToLower
+                props(key) = line.Substring(pos + 1).Trim
+                If key.IndexOf(".") > 0 AndAlso Not members.Contains(key.Substring(0, key.IndexOf("."))) Then
+                    members.Add(key.Substring(0, key.IndexOf(".")))
+                End If
+            End If
+        Next
+        Dim v = Function(key As String) If(props.ContainsKey(key), props(key), "")
+        Dim sfont As String = v("fontname").Replace("""", "")
+
+        Select Case sbaseclass
+            Case "label"
+                Add_to_label_array(objparent, sname, v("caption"), v("left"), v("top"), v("width"), v("height"), v("tabindex"), sfont, v("fontsize"))
+            Case "textbox"
+                Add_to_text_array(objparent, sname, v("tooltiptext"), v("left"), v("top"), v("width"), v("height"), v("tabindex"), _
+                                  v("enabled").ToUpper <> ".F.", Val(v("maxlength")), smultiline, sfont, v("fontsize"))
+            Case "combobox"
+                Add_to_combo_array(objparent, sname, v("tooltiptext"), v("left"), v("top"), v("width"), v("height"), v("tabindex"), sfont, v("fontsize"))
+            Case "listbox"
+                Add_to_list_array(objparent, sname, v("tooltiptext"), v("left"), v("top"), v("width"), v("height"), v("tabindex"), sfont, v("fontsize"))
+            Case "commandbutton"
+                Add_to_cmds_array(objparent, sname, v("caption"), v("tooltiptext"), v("left"), v("top"), v("width"), v("height"), v("tabindex"), sfont, v("fontsize"))
+            Case "checkbox"
+                Add_to_check_array(objparent, sname, v("caption"), v("tooltiptext"), v("left"), v("top"), v("width"), v("height"), v("tabindex"), sfont, v("fontsize"))
+            Case "spinner"
+                Add_to_spinner_Array(objparent, sname, v("left"), v("top"), v("width"), v("height"), v("tabindex"))
+            Case "image"
+                Add_to_picture_Array(objparent, sname, v("left"), v("top"), v("width"), v("height"), v("tabindex"), v("picture").Replace("""", ""))
+            Case "grid"
+                Add_to_DataGrid_Array(objparent, sname, v("left"), v("top"), v("width"), v("height"), v("tabindex"))
+            Case "shape"
+                Add_to_groupbox_Array(objparent, sname, v("left"), v("top"), v("width"), v("height"), v("tabindex"))
+            Case "container", "optiongroup"
+                Add_to_panel_Array(objparent, sname, v("left"), v("top"), v("width"), v("height"), v("tabindex"), v("backcolor"))
+                If sbaseclass = "optiongroup" Then
+                    ' Each button gets a row of its own whose parent is the group, so getparent
+                    ' places it inside the group's panel.
+                    For Each m As String In members
+                        Dim rname As String = sname & "_" & m
+                        Controls_Pages(cc, 0) = rname
+                        Controls_Pages(cc, 1) = "optionbutton"
+                        Controls_Pages(cc, 2) = sname
+                        Controls_Pages(cc, 3) = ""
+                        cc = cc + 1
+                        Add_to_radio_array(sname, rname, v(m & ".caption"), v(m & ".tooltiptext"), v(m & ".left"), v(m & ".top"), v(m & ".width"), v(m & ".height"), v(m & ".tabindex"))
+                    Next
+                End If
+            Case "pageframe"
+                ' TabPageNames and Pages are filled side by side from their first free row.
+                Dim k As Integer = 0
+                Do While TabPageNames(k, 0) IsNot Nothing
+                    k += 1
+                Loop
+                For Each m As String In members
+                    Dim pname As String = v(m & ".name").Replace("""", "").ToLower
+                    If pname = "" Then pname = m
+                    TabPageNames(k, 0) = pname
+                    TabPageNames(k, 1) = sname
+                    TabPageNames(k, 2) = v(m & ".caption")
+                    Pages(k) = New TabPage(TabPageNames(k, 2))
+                    Pages(k).Name = sname & "_" & pname
+                    k += 1
+                Next
+                Add_to_tabcontrol_array(objparent, sname, Val(v("pagecount")), v("left"), v("top"), v("width"), v("height"), v("tabindex"))
+        End Select
     End Sub
 
 End Class
