@@ -237,8 +237,8 @@ Partial Class Form3
         labels(l).Name = sname
         If FontName = "" Then FontName = "Arial"
         If fontSize = "" Then fontSize = "8"
-        ' fontSize converts implicitly to Single, so "8.5" is kept as 8.5.
-        labels(l).Font = New Font(FontName, fontSize)
+        ' Val reads fontSize with a decimal point whatever the culture, so "8.5" is kept as 8.5.
+        labels(l).Font = New Font(FontName, CSng(Val(fontSize)))
         FontName = labels(l).Font.Name
         If swidth = "" Or swidth.IndexOf(".") >= 0 Then swidth = "50"
         If sheight = "" Or sheight.IndexOf(".") >= 0 Then sheight = "16"
@@ -267,7 +267,7 @@ Partial Class Form3
         If FontName = "" Then FontName = "Arial"
         If fontSize = "" Then fontSize = "8"
         ' CInt rounds a fractional size to a whole number, unlike labels and text boxes.
-        checks(h).Font = New Font(FontName, CInt(fontSize))
+        checks(h).Font = New Font(FontName, CInt(Val(fontSize)))
         If swidth = "" Or swidth.IndexOf(".") >= 0 Then swidth = "50"
         If sheight = "" Or sheight.IndexOf(".") >= 0 Then sheight = "16"
         checks(h).Size = New Size(swidth, sheight)
@@ -389,14 +389,14 @@ Partial Class Form3
                 ss2 = ss2.Substring(ss2.IndexOf(",") + 1)
                 il += 1
             Loop
-            Dim ia As Integer = 0
+            Dim ia As Integer = 255
             ' With three or more commas the first field is alpha. "128,255,0,0" gives a = 128, r =
             ' 255, g = 0, b = 0.
             If il > 2 Then
                 ia = BackColor.Trim().Substring(0, BackColor.IndexOf(","))
                 BackColor = BackColor.Trim().Substring(BackColor.IndexOf(",") + 1)
             End If
-            ' With only two commas ia stays 0, so the panel color is fully transparent.
+            ' With only two commas ia stays 255, so the panel color is opaque.
             If il > 0 Then
                 Dim ir As Integer = BackColor.Trim().Substring(0, BackColor.IndexOf(","))
                 BackColor = BackColor.Trim().Substring(BackColor.IndexOf(",") + 1)
@@ -441,7 +441,7 @@ Partial Class Form3
         texts(x).Name = sname
         If FontName = "" Then FontName = "Arial"
         If fontSize = "" Then fontSize = "8"
-        texts(x).Font = New Font(FontName, fontSize)
+        texts(x).Font = New Font(FontName, CSng(Val(fontSize)))
         If swidth = "" Or swidth.IndexOf(".") >= 0 Then swidth = "50"
         If sheight = "" Or sheight.IndexOf(".") >= 0 Then sheight = "16"
         texts(x).Size = New Size(swidth, sheight)

@@ -29,7 +29,7 @@ Partial Public Class Form3
         If FontName = "" Then FontName = "Arial"
         ' With both font values empty the control gets Arial at 8 points.
         If fontSize = "" Then fontSize = "8"
-        listboxes(ls).Font = New Font(FontName, CSng(fontSize))
+        listboxes(ls).Font = New Font(FontName, CSng(Val(fontSize)))
         If swidth = "" Or swidth.IndexOf(".") >= 0 Then swidth = "50"
         If sheight = "" Or sheight.IndexOf(".") >= 0 Then sheight = "50"
         listboxes(ls).Size = New Size(CInt(swidth), CInt(sheight))
@@ -69,7 +69,7 @@ Partial Public Class Form3
         combos(c).Name = sname
         If FontName = "" Then FontName = "Arial"
         If fontSize = "" Then fontSize = "8"
-        combos(c).Font = New Font(FontName, CSng(fontSize))
+        combos(c).Font = New Font(FontName, CSng(Val(fontSize)))
         If swidth = "" Or swidth.IndexOf(".") >= 0 Then swidth = "50"
         ' Combo boxes default to 16 high, where list boxes default to 50.
         If sheight = "" Or sheight.IndexOf(".") >= 0 Then sheight = "16"
@@ -106,7 +106,7 @@ Partial Public Class Form3
         Cmds(d).Name = sname
         If FontName = "" Then FontName = "Arial"
         If fontSize = "" Then fontSize = "8"
-        Cmds(d).Font = New Font(FontName, CSng(fontSize))
+        Cmds(d).Font = New Font(FontName, CSng(Val(fontSize)))
         Cmds(d).Text = CStr(Chk_Validate(scaption))
         If swidth = "" Or swidth.IndexOf(".") >= 0 Then swidth = "50"
         If sheight = "" Or sheight.IndexOf(".") >= 0 Then sheight = "16"
@@ -153,7 +153,9 @@ Partial Public Class Form3
         If Not stabindex = "" Then TabControls(p).TabIndex = CInt(stabindex)
         '********vfp page's names****************************************************
 
+        ' Pass l adds the l-th page of this control, so each page is added once.
         For l = 1 To spgcount
+            Dim k As Integer = 0
             For ii = 0 To TabPageNames.GetUpperBound(0)
                 ' TabPageNames must be filled from row 0 with no gaps; the first empty row ends
                 ' the scan.
@@ -161,7 +163,8 @@ Partial Public Class Form3
                 ' Names are compared after trimming, so padded names from the old form still
                 ' match.
                 If TabPageNames(ii, 1).Trim.Equals(TabControls(p).Name.Trim) Then
-                    TabControls(p).TabPages.Add(New TabPage(TabPageNames(ii, 1).Trim + "_" + TabPageNames(ii, 0).Trim))
+                    k += 1
+                    If k = l Then TabControls(p).TabPages.Add(New TabPage(TabPageNames(ii, 1).Trim + "_" + TabPageNames(ii, 0).Trim))
                 End If
             Next ii
         Next l
@@ -325,7 +328,7 @@ Partial Public Class Form3
         ss = ss & sname & ".Text = " + Chr(34) + Chr(34) + vbCrLf
         ss = ss & sname & ".Size = New System.Drawing.Size(" & txt.Width & ", " & txt.Height & ")" + vbCrLf
         ss = ss & sname & ".TabIndex = " & txt.TabIndex & vbCrLf
-        ss = ss & sname & ".Font = New Font(" + Chr(34) & txt.Font.Name & Chr(34) & " , " & txt.Font.Size & " )" + vbCrLf
+        ss = ss & sname & ".Font = New Font(" + Chr(34) & txt.Font.Name & Chr(34) & " , " & txt.Font.Size.ToString(System.Globalization.CultureInfo.InvariantCulture) & " )" + vbCrLf
         ss = ss & sname & ".multiline = " & txt.Multiline & vbCrLf
         ' The stored tooltip is inserted as-is as the second argument; it must already be a valid
         ' VB expression.
@@ -343,7 +346,7 @@ Partial Public Class Form3
         ss = ss & sname & ".Name = " + Chr(34) + sname + Chr(34) + vbCrLf
         ss = ss & sname & ".Size = New System.Drawing.Size(" & lbl.Width & ", " & lbl.Height & ")" + vbCrLf
         ss = ss & sname & ".TabIndex = " & lbl.TabIndex & vbCrLf
-        ss = ss & sname & ".Font = New Font(" + Chr(34) & lbl.Font.Name & Chr(34) & " , " & lbl.Font.Size & " )" + vbCrLf
+        ss = ss & sname & ".Font = New Font(" + Chr(34) & lbl.Font.Name & Chr(34) & " , " & lbl.Font.Size.ToString(System.Globalization.CultureInfo.InvariantCulture) & " )" + vbCrLf
         ' A label with no text gets an empty literal. Non-empty text is emitted without added
         ' quotes, so it must already be written as a VB expression.
         If lbl.Text = "" Then
@@ -365,7 +368,7 @@ Partial Public Class Form3
         ss = ss & sname & ".Name = " + Chr(34) + sname + Chr(34) + vbCrLf
         ss = ss & sname & ".Size = New System.Drawing.Size(" & chk.Width & ", " & chk.Height & ")" + vbCrLf
         ss = ss & sname & ".TabIndex = " & chk.TabIndex & vbCrLf
-        ss = ss & sname & ".Font = New Font(" + Chr(34) & chk.Font.Name & Chr(34) & " , " & chk.Font.Size & " )" + vbCrLf
+        ss = ss & sname & ".Font = New Font(" + Chr(34) & chk.Font.Name & Chr(34) & " , " & chk.Font.Size.ToString(System.Globalization.CultureInfo.InvariantCulture) & " )" + vbCrLf
         caption = ""
         caption = chk.Text
         ' An empty caption becomes "" so the generated assignment stays valid. Other captions are
@@ -386,7 +389,7 @@ Partial Public Class Form3
         ss = ss & sname & ".Name = " + Chr(34) + sname + Chr(34) + vbCrLf
         ss = ss & sname & ".Size = New System.Drawing.Size(" & rdb.Width & ", " & rdb.Height & ")" + vbCrLf
         ss = ss & sname & ".TabIndex = " & rdb.TabIndex & vbCrLf
-        ss = ss & sname & ".Font = New Font(" + Chr(34) & rdb.Font.Name & Chr(34) & " , " & rdb.Font.Size & " )" + vbCrLf
+        ss = ss & sname & ".Font = New Font(" + Chr(34) & rdb.Font.Name & Chr(34) & " , " & rdb.Font.Size.ToString(System.Globalization.CultureInfo.InvariantCulture) & " )" + vbCrLf
         caption = ""
         caption = rdb.Text
         ' Same caption rule as check boxes: empty becomes "", anything else is pasted unquoted.

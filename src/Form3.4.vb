@@ -112,9 +112,9 @@ Partial Public Class Form3
         form_str = form_str & cname & ".Size = New System.Drawing.Size(" & cmb.Width & ", " & cmb.Height & ")" & Chr(13) & Chr(10)
         form_str = form_str & cname & ".TabIndex = " & cmb.TabIndex & Chr(13) & Chr(10)
         ' The unqualified Font in the generated line resolves only if the generated file imports
-        ' System.Drawing. The font name is quoted and the size is written as the number it
-        ' converts to.
-        form_str = form_str & cname & ".Font = New Font(""" + cmb.Font.Name + """ , " & cmb.Font.Size & " )" + Chr(13) + Chr(10)
+        ' System.Drawing. The font name is quoted and the size is written with a decimal point,
+        ' whatever the culture.
+        form_str = form_str & cname & ".Font = New Font(""" + cmb.Font.Name + """ , " & cmb.Font.Size.ToString(System.Globalization.CultureInfo.InvariantCulture) & " )" + Chr(13) + Chr(10)
         captname = ToolTip1.GetToolTip(cmb)
         If captname = "" Then
             captname = """"""
@@ -149,7 +149,7 @@ Partial Public Class Form3
         form_str = form_str & cname & ".UseVisualStyleBackColor = True" & Chr(13) & Chr(10)
         form_str = form_str & cname & ".Size = New System.Drawing.Size(" & cmd.Width & ", " & cmd.Height & ")" & Chr(13) & Chr(10)
         form_str = form_str & cname & ".TabIndex = " & cmd.TabIndex & Chr(13) & Chr(10)
-        form_str = form_str & cname & ".Font = New Font(""" + cmd.Font.Name + """ , " & cmd.Font.Size & " )" + Chr(13) + Chr(10)
+        form_str = form_str & cname & ".Font = New Font(""" + cmd.Font.Name + """ , " & cmd.Font.Size.ToString(System.Globalization.CultureInfo.InvariantCulture) & " )" + Chr(13) + Chr(10)
 
         captname = ToolTip1.GetToolTip(cmd)
         If captname = "" Then

@@ -176,7 +176,7 @@ Partial Public Class Form3
         End If
         Dim ix As Integer = 0
         ix = Me.myfilename.LastIndexOf(Path.DirectorySeparatorChar)
-        cnv_pathds = Me.myfilename.Substring(0, ix - 1)
+        cnv_pathds = Me.myfilename.Substring(0, ix)
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
@@ -211,8 +211,8 @@ Partial Public Class Form3
     End Sub
 
     ''' <summary>
-    ''' Reopens both output files. It writes a blank line before the header when the previous
-    ''' content already contained End Module or ENDDEFINE.
+    ''' Reopens both output files to add to their previous content. It writes a blank line before
+    ''' the header when that content already contained End Module or ENDDEFINE.
     ''' </summary>
     Private Sub prep_files()
 
@@ -232,7 +232,7 @@ Partial Public Class Form3
         End Try
 
         Me.VBfile_Module = New StreamWriter(New FileStream(Me.Module_Name, _
-                     FileMode.Create, FileAccess.Write))
+                     FileMode.Append, FileAccess.Write))
         ' The test uses > 0, so a match at index 0 is not counted.
         If myfile_Module.IndexOf("End Module") > 0 Then
             Me.VBfile_Module.WriteLine("")
@@ -249,7 +249,7 @@ Partial Public Class Form3
         Catch ex As Exception
         End Try
 
-        Me.Foxfile_ClassDLL = New StreamWriter(New FileStream(Me.Fox_Class, FileMode.Create, _
+        Me.Foxfile_ClassDLL = New StreamWriter(New FileStream(Me.Fox_Class, FileMode.Append, _
                                               FileAccess.Write))
         If myfile_Fox.IndexOf("ENDDEFINE") > 0 Then
             Me.Foxfile_ClassDLL.WriteLine("")

@@ -94,7 +94,7 @@ Partial Public Class Form3
         'set filedes as sct
         Dim filedes As String
         filedes = TextBox1.Text.Trim
-        filedes = filedes.Replace(".scx", ".sct")
+        filedes = Path.ChangeExtension(filedes, ".sct")
 
         ' The file is opened and closed only to prove the .sct exists.
         Try
@@ -165,6 +165,7 @@ Partial Public Class Form3
             End If
 
             successedop = False
+            ofile.Close()
             Exit Sub
 
         End Try
@@ -345,13 +346,13 @@ prep_files:
             If lines(cont).IndexOf("Caption") >= 0 And lines(cont).IndexOf("HalfHeightCaption") < 0 Then
                 Dim lc_caption As String
                 lc_caption = lines(cont)
-                lc_caption = lc_caption.Replace("Caption = ", "")
+                lc_caption = lc_caption.Replace("Caption = ", "").Trim
 
-                pos1 = lines(cont).IndexOf("""")
+                pos1 = lc_caption.IndexOf("""")
                 If pos1 = 0 Then
 
-                    frm_caption = lines(cont).Substring(pos1 + 1, lines(cont).Length - pos1 - 2)
-                    frm_caption = frm_caption.Trim
+                    frm_caption = lc_caption.Substring(pos1 + 1, lc_caption.Length - pos1 - 2)
+                    frm_caption = """" & frm_caption.Trim & """"
                 Else
                     'if the content of the caption exists but it has no double parenthesis surrounding, less the first and last char to add later the parenthesis.
                     '=============================================================================================================

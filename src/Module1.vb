@@ -9,7 +9,7 @@ Module Module1
     Public Function GetDriveSerialNumber(Optional ByVal DriveLetter As String = "") As Long
         Dim objFSO As New Scripting.FileSystemObject
         Dim objDrive As Object
-        Dim lngSerialNumber As Integer
+        Dim lngSerialNumber As Long
         Dim x As String = Directory.GetCurrentDirectory()
 
         If DriveLetter <> "" Then
@@ -20,8 +20,9 @@ Module Module1
 
         With objDrive
             If .IsReady Then
-                ' Abs keeps real serials nonnegative, so -1 can only mean the drive was not ready.
-                lngSerialNumber = Math.Abs(.SerialNumber)
+                ' The serial is read as the unsigned number it is, so -1 can only mean the drive was
+                ' not ready.
+                lngSerialNumber = .SerialNumber And &HFFFFFFFFL
             Else
                 lngSerialNumber = -1
             End If
@@ -68,6 +69,7 @@ Module Module1
             End If
             'Save Value
             RegKey.SetValue(ValueName, Value)
+            RegKey.Close()
             Return True
         Catch ex As Exception
             Return False

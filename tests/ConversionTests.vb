@@ -1,4 +1,7 @@
+Imports System.Globalization
 Imports System.IO
+Imports System.Reflection
+Imports System.Threading
 
 ' The rules of Form3.Convert: each screen holds the form and at most four controls, since the
 ' demo edition keeps a screen's first five objects.
@@ -15,6 +18,10 @@ Public Class ConversionTests
         Return WriteScreen(dir, name, {Row("form", "Form1", "", "", "Caption = ""Customer""", "Width = 400", "Height = 300", "BackColor = 255,255,192")}.Concat(controls).ToArray())
     End Function
 
+    Private Function Field(Of T)(ByVal name As String) As T
+        Return CType(GetType(Form3).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), T)
+    End Function
+
     Private Function Converted(ByVal name As String, ByVal ParamArray controls()() As String) As String
         Assert.True(Convert(form, Screen(name, controls), dir))
         Return CompileAndOpen(dir, name)
@@ -27,7 +34,8 @@ Public Class ConversionTests
             Row("textbox", "Text1", "Form1", "", "Left = 80", "Top = 10", "Width = 200", "ToolTipText = ""Customer name""", "Enabled = .F.", "MaxLength = 30"),
             Row("editbox", "Edit1", "Form1", "", "Left = 80", "Top = 40", "Width = 200", "Height = 60"),
             Row("combobox", "Combo1", "Form1", "", "Left = 80", "Top = 110", "TabIndex = 4"))
-        Assert.Contains("Me.width = 405" & vbLf & "Me.height = 335", vb)
+        Assert.Contains("Me.text = ""Customer""" & vbLf & "Me.width = 405" & vbLf & "Me.height = 335", vb)
+        Assert.Contains("Handles MyBase.Load" & vbLf & "Me.text = ""Customer""" & vbLf & "End Sub", vb)
         Assert.Contains("Me.BackColor = Color.FromArgb(255,255,192)", vb)
         Assert.Contains("form1_label1.Location = New System.Drawing.Point(10, 12)" & vbLf & "form1_label1.Name = ""form1_label1""" & vbLf & "form1_label1.Size = New System.Drawing.Size(60, 17)", vb)
         Assert.Contains(" , 9 )" & vbLf & "form1_label1.Text = ""Name""", vb)
@@ -66,6 +74,7 @@ Public Class ConversionTests
         Assert.Contains("form1_optiongroup1_option1.Text = ""Yes""" & vbLf & "Me.form1_optiongroup1.Controls.Add(Me.form1_optiongroup1_option1)", vb)
         Assert.Contains("form1_optiongroup1_option2.Location = New System.Drawing.Point(1, 25)", vb)
         Assert.Contains("form1_optiongroup1.BackColor = System.Drawing.Color.FromArgb(0,128,255)", vb)
+        Assert.Equal(System.Drawing.Color.FromArgb(255, 0, 128, 255), Field(Of Panel())("panels")(0).BackColor)
         Assert.Contains("form1_spinner1.Size = New System.Drawing.Size(60, ", vb)
         Assert.Contains("form1_image1.Imagelocation = ""..\graphics\logo.bmp""", vb)
         Assert.Contains("form1_shape1 = New System.Windows.Forms.groupbox " & vbLf & "form1_shape1.Location = New System.Drawing.Point(5, 100)", vb)
@@ -84,6 +93,7 @@ Public Class ConversionTests
         Assert.DoesNotContain("column1", vb)
         Assert.Contains("Me.form1_pageframe1.controls.Add(Me.form1_pageframe1_page2)" & vbLf & "Me.form1_pageframe1_page2.text = ""Second""", vb)
         Assert.Contains("Friend WithEvents form1_pageframe1_page1 As System.Windows.Forms.TabPage", vb)
+        Assert.Equal({"form1_pageframe1_page1", "form1_pageframe1_page2"}, Field(Of TabControl())("TabControls")(0).TabPages.Cast(Of TabPage).Select(Function(t) t.Text))
     End Sub
 
     <Fact>
@@ -95,6 +105,23 @@ Public Class ConversionTests
         vb = Converted("plain", Row("label", "Label2", "Form1", "", "Caption = ""Alone"""))
         Assert.DoesNotContain("pageframe1", vb)
         Assert.Contains("Me.Controls.Add(Me.form1_label2)", vb)
+    End Sub
+
+    <Fact>
+    Public Sub FontSizesKeepTheirDecimalPointUnderACommaCulture()
+        Dim culture As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+        Try
+            Dim vb As String = Converted("fonts",
+                Row("combobox", "Combo1", "Form1", "", "FontSize = 8.5"),
+                Row("commandbutton", "Command1", "Form1", "", "Caption = ""OK""", "FontSize = 9.5"),
+                Row("optiongroup", "Optiongroup1", "Form1", "", "Option1.Caption = ""Yes""", "Option1.Name = ""Option1"""))
+            Assert.Contains(" , 8.5 )" & vbLf & "me.tooltip1.settooltip(form1_combo1", vb)
+            Assert.Contains(" , 9.5 )" & vbLf & "Me.tooltip1.settooltip(form1_command1", vb)
+            Assert.Contains(" , " & Control.DefaultFont.Size.ToString(CultureInfo.InvariantCulture) & " )" & vbLf & "form1_optiongroup1_option1.Text", vb)
+        Finally
+            Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>

@@ -44,6 +44,7 @@ Public Class JobTests
         Answer("Open|" & scx)
         form.Button2.PerformClick()
         Assert.Equal(scx, form.TextBox1.Text)
+        Assert.Equal(dir.ToLower, GetType(Form3).GetField("cnv_pathds", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form))
     End Sub
 
     <Fact>
@@ -77,6 +78,11 @@ Public Class JobTests
         Assert.Contains("Public Sub form1_command1_click()", File.ReadAllText(Path.Combine(dir, "cust-edit_Module_Main.vb")))
         Assert.Contains("Procedure form1_command1_click", File.ReadAllText(Path.Combine(dir, "cust-edit_DllClass_Main.prg")))
         Assert.False(form.ProgressBar1.Visible)
+        File.AppendAllText(Path.Combine(dir, "cust-edit_Module_Main.vb"), "' my own code" & vbCrLf)
+        Answer("Yes", "OK")
+        form.Button1.PerformClick()
+        Dim again As String = File.ReadAllText(Path.Combine(dir, "cust-edit_Module_Main.vb")).Replace(vbCrLf, vbLf)
+        Assert.Contains("End Module" & vbLf & vbLf & "' my own code" & vbLf & vbLf & "Public Module cust_edit_Module_Main", again)
     End Sub
 
     <Fact>
