@@ -1,16 +1,4 @@
-Imports System.Drawing.Design.UITypeEditor
-Imports System.Drawing.Drawing2D.GraphicsPath
-Imports System.Drawing.Design
-Imports System.Drawing.Brushes
-Imports System.Drawing.Pen
-Imports System.Runtime
-Imports System.Runtime.Remoting
-Imports System.Reflection
-Imports Microsoft.Win32
 Imports System.IO
-Imports System.Drawing.Bitmap
-Imports System.Drawing.Graphics
-Imports System.Drawing.Image
 Partial Public Class Form3
     Inherits System.Windows.Forms.Form
 
