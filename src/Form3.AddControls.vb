@@ -83,7 +83,7 @@ Partial Class Form3
         ' Panels are declared first and written twice: with True before every other control and
         ' with False after all of them.
         Declare_panels(f, panels)
-        Write_TabCOntrols(f, TabControls)
+        Write_TabControls(f, TabControls)
         Write_panels(f, panels, True)
         Write_Labels(f, labels)
         Write_texts(f, texts)
@@ -130,7 +130,7 @@ Partial Class Form3
         Dim procname As String
         Dim line As String
         Dim sfoundendproc As Boolean = False
-        Dim step1 As Integer = 0
+        Dim inproc As Integer = 0
         ' Splitting on vbCr alone leaves the LF of a CRLF pair at the start of each following
         ' line. That LF is stripped further down.
         Dim lignes() As String = frm_methodes.Split(vbCr)
@@ -140,13 +140,13 @@ Partial Class Form3
             line = line.ToLower()
             ' Because of that leading LF, an "endproc" at the start of a line is found at index 1.
             If (line.IndexOf("endproc") > 0) Then
-                step1 = 0
+                inproc = 0
                 sfoundendproc = True
             End If
-            ' A "procedure" line opens a new routine only while step1 is 0, which is at the start
+            ' A "procedure" line opens a new routine only while inproc is 0, which is at the start
             ' or after an "endproc" line. Otherwise it is copied as a body line.
-            If (line.IndexOf("procedure") >= 0) And (step1 = 0) Then
-                step1 = 1
+            If (line.IndexOf("procedure") >= 0) And (inproc = 0) Then
+                inproc = 1
                 line = line.Replace("procedure", "").Trim()
                 line = line.Replace(".", "_")
                 ' For example, obj_name "form1" and "procedure cmdok.click" give
@@ -429,7 +429,7 @@ Partial Class Form3
         DataGrids(g).ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         g += 1
     End Sub
-    Private Sub Add_to_text_array(ByVal objparent As String, ByVal sname As String, ByVal stooltip As String, ByVal coordx As String, ByVal coordy As String, ByVal swidth As String, ByVal sheight As String, ByVal stabindex As String, ByVal senabled As Boolean, ByVal smaxlenght As Integer, ByVal smultiline As Boolean, ByVal FontName As String, ByVal fontSize As String)
+    Private Sub Add_to_text_array(ByVal objparent As String, ByVal sname As String, ByVal stooltip As String, ByVal coordx As String, ByVal coordy As String, ByVal swidth As String, ByVal sheight As String, ByVal stabindex As String, ByVal senabled As Boolean, ByVal smaxlength As Integer, ByVal smultiline As Boolean, ByVal FontName As String, ByVal fontSize As String)
         texts(x) = New TextBox()
         If coordx = "" Or coordx.IndexOf(".") >= 0 Then
             coordx = "1"
@@ -449,7 +449,7 @@ Partial Class Form3
         texts(x).Text = ""
         texts(x).Enabled = senabled
         ' MaxLength throws ArgumentOutOfRangeException for a negative value.
-        texts(x).MaxLength = smaxlenght
+        texts(x).MaxLength = smaxlength
         ' This is the smultiline parameter, which shadows the field of the same name.
         texts(x).Multiline = smultiline
         If stooltip = "" Then stooltip = Chr(34) + Chr(34)

@@ -278,8 +278,8 @@ Partial Public Class Form3
             ' batch still runs.
             Try
                 Me.TextBox1.Text = (OpenFileDialog1.FileNames(i))
-                Dim isRep As Boolean
-                Convert(isRep)
+                Dim succeeded As Boolean
+                Convert(succeeded)
             Catch myex As Exception
                 Me.write_error(myex.Message)
             End Try
@@ -297,14 +297,14 @@ Partial Public Class Form3
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
         ' Converts the screen of TextBox1 into the folder chosen with Button4.
-        Dim isRep As Boolean
+        Dim succeeded As Boolean
         Try
-            Convert(isRep)
+            Convert(succeeded)
         Catch myex As Exception
             Me.write_error(myex.Message)
         End Try
 
-        If isRep Then
+        If succeeded Then
             Me.ProgressBar1.Value = 100
             MsgBox("Done", MsgBoxStyle.Information, "Conversion")
         End If
@@ -316,11 +316,11 @@ Partial Public Class Form3
     Private Sub write_error(ByVal mes)
         ' Error logs go to a fixed folder that must already exist, since FileStream does not
         ' create directories. FileMode.Create keeps only the last message for each screen name.
-        Dim Module_Name As String = "C:\vfp2vb_form_converter\noconverted\" + Me.myfilename
-        Dim myfile_Module As New StreamWriter(New FileStream(Module_Name + "_Error_Cnv.txt", _
+        Dim Error_Name As String = "C:\vfp2vb_form_converter\noconverted\" + Me.myfilename
+        Dim myfile_Error As New StreamWriter(New FileStream(Error_Name + "_Error_Cnv.txt", _
                                                  FileMode.Create, FileAccess.Write))
-        myfile_Module.Write(mes)
-        myfile_Module.Close()
+        myfile_Error.Write(mes)
+        myfile_Error.Close()
     End Sub
 
     Private Sub TextBox3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)

@@ -259,21 +259,21 @@ Partial Public Class Form3
             F.WriteLine(Print_listboxes(listboxes(n)))
         Next
     End Sub
-    Private Sub Write_cmds(ByVal F As IO.StreamWriter, ByVal texts() As Button)
+    Private Sub Write_cmds(ByVal F As IO.StreamWriter, ByVal Cmds() As Button)
         Dim n As Integer
         For n = 0 To Cmds.GetUpperBound(0)
             If Cmds(n) Is Nothing Then Exit Sub
             F.WriteLine(Print_cmd(Cmds(n)))
         Next
     End Sub
-    Private Sub Write_TabCOntrols(ByVal F As IO.StreamWriter, ByVal TabControls() As TabControl)
+    Private Sub Write_TabControls(ByVal F As IO.StreamWriter, ByVal TabControls() As TabControl)
         Dim n As Integer
         For n = 0 To TabControls.GetUpperBound(0)
             If TabControls(n) Is Nothing Then Exit Sub
             F.WriteLine(Print_TabControl(TabControls(n)))
         Next
     End Sub
-    Private Sub Write_combos(ByVal F As IO.StreamWriter, ByVal texts() As ComboBox)
+    Private Sub Write_combos(ByVal F As IO.StreamWriter, ByVal combos() As ComboBox)
         Dim n As Integer
         For n = 0 To combos.GetUpperBound(0)
             If combos(n) Is Nothing Then Exit Sub

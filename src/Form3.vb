@@ -7,11 +7,13 @@ Partial Public Class Form3
     Dim d As Integer
     Dim cc As Integer
 
-    ' in coontrollpage array position:
+    ' in Controls_Pages array position:
     '   0=object name
     '   1=base class (ie., Label, Combo, TextBox, etc...)
     '   2=parent
     '   3=properties
+    '   4=methods
+    '   5=class
 
     Dim frm_name As String
     Dim frm_caption As String
@@ -37,12 +39,12 @@ Partial Public Class Form3
     Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
 
     ''' <summary>
-    ''' successedop turns False only when the screen table cannot be opened; the No answer and the
+    ''' succeeded turns False only when the screen table cannot be opened; the No answer and the
     ''' missing-.sct exit both leave it True.
     ''' </summary>
-    Private Sub Convert(ByRef successedop As Boolean)
+    Private Sub Convert(ByRef succeeded As Boolean)
 
-        successedop = True
+        succeeded = True
         ProgressBar1.Visible = True
         ProgressBar1.Value = 10
 
@@ -50,17 +52,17 @@ Partial Public Class Form3
 
         reset_values()
 
-        Dim myPosiion As Integer = 0
+        Dim myPosition As Integer = 0
         Dim myPosition2 As Integer = 0
         Dim mydirectory As String
-        myPosiion = myfilename.ToLower.IndexOf(".scx")
+        myPosition = myfilename.ToLower.IndexOf(".scx")
         myPosition2 = myfilename.LastIndexOf(Path.DirectorySeparatorChar)
 
         mydirectory = myfilename.Substring(0, myPosition2).Trim
         ' Keeps the text between the last directory separator and ".scx": for
         ' "C:\screens\cust-edit.scx" that is 10 and 20, giving "cust-edit" (length 20 - 10 - 1 = 9).
         ' The path must contain both, or Substring throws.
-        myfilename = myfilename.Substring(myPosition2 + 1, myPosiion - myPosition2 - 1).Trim
+        myfilename = myfilename.Substring(myPosition2 + 1, myPosition - myPosition2 - 1).Trim
         vbfilename = pathds & "\" & myfilename & ".vb"
         ' "cust-edit" becomes "cust_edit", since a hyphen cannot appear in a Visual Basic name.
         myfilename_s = myfilename.Replace("-", "_")
@@ -140,12 +142,12 @@ Partial Public Class Form3
         Catch ex As Exception
             Try
                 ocommand.Connection.Close()
-            Catch ex_Renamed As Exception
+            Catch close_ex As Exception
             End Try
 
             Try
                 dreader.Close()
-            Catch ex_Renamed As Exception
+            Catch close_ex As Exception
             End Try
 
             msgError = ""
@@ -164,7 +166,7 @@ Partial Public Class Form3
                 MessageBox.Show(msgError, "Message", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
 
-            successedop = False
+            succeeded = False
             ofile.Close()
             Exit Sub
 
@@ -268,18 +270,17 @@ prep_files:
             Dim Prop As String
             Dim Methods_code As String
             Dim oclass As String
-            Dim parent As String
+            Dim baseclass As String
             obj = Controls_Pages(i, 0)
 
             oclass = Controls_Pages(i, 5)
 
-            ' Column 1 is the base class, not the parent; the parent path is column 2.
-            parent = Controls_Pages(i, 1)
-            Dim parent_original As String = Controls_Pages(i, 2)
+            baseclass = Controls_Pages(i, 1)
+            Dim parent As String = Controls_Pages(i, 2)
             Prop = Controls_Pages(i, 3)
             Methods_code = Controls_Pages(i, 4)
 
-            If parent = "form" Then
+            If baseclass = "form" Then
                 set_properties_form(Prop)
 
             Else
@@ -287,12 +288,12 @@ prep_files:
                 ' (pages can only go inside a form, and nothing goes inside a page)
 
                 smultiline = False
-                If parent = "editbox" Then
+                If baseclass = "editbox" Then
                     smultiline = True
-                    parent = "textbox"
+                    baseclass = "textbox"
                 End If
 
-                set_object_properties(obj, oclass, parent, Prop, parent_original)
+                set_object_properties(obj, oclass, baseclass, Prop, parent)
 
                 If Not Methods_code = "" Then
                     '  write_methods objects_code methods to file
