@@ -1,7 +1,6 @@
 Partial Public Class Form3
     Inherits System.Windows.Forms.Form
 
-                                                         'containering the Tabpages Names, parents and captions
     'functions for printing the tabcontrols/tabpages
     Private Function Print_TabControl(ByVal Pageframe As TabControl) As String
         Dim i As Integer

@@ -5,6 +5,7 @@ Partial Public Class Form3
     Private p As Integer
     Private ls As Integer
 
+    'containering the Tabpages Names, parents and captions
     Private TabPageNames(,) As String
     Private Sub Add_to_list_array(ByVal objparent As String, _
                               ByVal sname As String, _
