@@ -2,7 +2,6 @@ Partial Class Form3
     Inherits System.Windows.Forms.Form
 
     Private components As System.ComponentModel.IContainer
-    Private st_lang As Integer
     ''' <summary>
     ''' Each counter is the next free slot in its array: l for labels, x for texts, h for checks, rd
     ''' for radios, gp for group boxes, spn for spinners, pic for pictures, n for panels and g for
@@ -31,7 +30,6 @@ Partial Class Form3
     Private panels() As Panel
     Private grpboxes() As GroupBox
     Private DataGrids() As DataGridView
-    Private f As System.IO.StreamWriter
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
 
     ''' <summary>
@@ -248,10 +246,8 @@ Partial Class Form3
         labels(l).Text = Chk_Validate(scaption)
         l += 1
     End Sub
-    Private Function Chk_Validate(ByVal scaption As String)
-        Dim myline_s As String = scaption
-
-        Return myline_s
+    Private Function Chk_Validate(ByVal scaption As String) As String
+        Return scaption
 
     End Function
     Private Sub Add_to_check_array(ByVal objparent As String, ByVal sname As String, ByVal scaption As String, ByVal stooltip As String, ByVal coordx As String, ByVal coordy As String, ByVal swidth As String, ByVal sheight As String, ByVal stabindex As String, ByVal FontName As String, ByVal fontSize As String)

@@ -272,7 +272,7 @@ Partial Public Class Form3
         Me.TextBox2.Text = "C:\vfp2vb_form_converter\Dest_screens"
         Me.pathds = TextBox2.Text
 
-        Dim i As Integer = 0.0
+        Dim i As Integer
         For i = 0 To Me.OpenFileDialog1.FileNames.Length - 1
             ' Each file is converted in its own Try, so a failure is logged and the rest of the
             ' batch still runs.

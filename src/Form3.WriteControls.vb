@@ -108,7 +108,7 @@ Partial Public Class Form3
         If FontName = "" Then FontName = "Arial"
         If fontSize = "" Then fontSize = "8"
         Cmds(d).Font = New Font(FontName, CSng(Val(fontSize)))
-        Cmds(d).Text = CStr(Chk_Validate(scaption))
+        Cmds(d).Text = Chk_Validate(scaption)
         If swidth = "" Or swidth.IndexOf(".") >= 0 Then swidth = "50"
         If sheight = "" Or sheight.IndexOf(".") >= 0 Then sheight = "16"
         Cmds(d).Size = New Size(CInt(swidth), CInt(sheight))
@@ -293,7 +293,7 @@ Partial Public Class Form3
     ''' "Me". If the name appears in column 0 of Controls_Pages and column 2 differs from frm_name,
     ''' it returns "Me." plus that container. A row ("Text1", ..., "Page1") gives "Me.Page1".
     ''' </summary>
-    Public Function getparent(ByVal sname As String)
+    Public Function getparent(ByVal sname As String) As String
         Dim n As Integer
         Dim str As String
         str = ""
@@ -322,7 +322,7 @@ Partial Public Class Form3
         Dim ss, sname, sparent As String
         ss = ""
         sname = txt.Name
-        sparent = CStr(getparent(sname))
+        sparent = getparent(sname)
         ss = sname & " = New System.Windows.Forms.textbox " + vbCrLf
         ss = ss & sname & ".Location = New System.Drawing.Point(" & txt.Location.X & ", " & txt.Location.Y & ")" + vbCrLf
         ss = ss & sname & ".Name = " + Chr(34) + sname + Chr(34) + vbCrLf
@@ -341,7 +341,7 @@ Partial Public Class Form3
         Dim ss, sname, sparent As String
         ss = ""
         sname = lbl.Name
-        sparent = CStr(getparent(sname))
+        sparent = getparent(sname)
         ss = sname & " = New System.Windows.Forms.label " + vbCrLf
         ss = ss & sname & ".Location = New System.Drawing.Point(" & lbl.Location.X & ", " & lbl.Location.Y & ")" + vbCrLf
         ss = ss & sname & ".Name = " + Chr(34) + sname + Chr(34) + vbCrLf
@@ -363,7 +363,7 @@ Partial Public Class Form3
         Dim caption As String
         ss = ""
         sname = chk.Name
-        sparent = CStr(getparent(sname))
+        sparent = getparent(sname)
         ss = sname & " = New System.Windows.Forms.checkbox " + vbCrLf
         ss = ss & sname & ".Location = New System.Drawing.Point(" & chk.Location.X & ", " & chk.Location.Y & ")" + vbCrLf
         ss = ss & sname & ".Name = " + Chr(34) + sname + Chr(34) + vbCrLf
@@ -384,7 +384,7 @@ Partial Public Class Form3
         Dim caption As String
         ss = ""
         sname = rdb.Name
-        sparent = CStr(getparent(sname))
+        sparent = getparent(sname)
         ss = sname & " = New System.Windows.Forms.radiobutton " + vbCrLf
         ss = ss & sname & ".Location = New System.Drawing.Point(" & rdb.Location.X & ", " & rdb.Location.Y & ")" + vbCrLf
         ss = ss & sname & ".Name = " + Chr(34) + sname + Chr(34) + vbCrLf

@@ -172,8 +172,6 @@ Partial Public Class Form3
 
         End Try
 
-prep_files:
-
         prep_files()
 
 
@@ -221,9 +219,7 @@ prep_files:
 
                 Controls_Pages(cc, 1) = pbaseclass
 
-                Dim temp_parent As String = ""
-                temp_parent = pparent
-                temp_parent = temp_parent.Replace(".", "_")
+                Dim temp_parent As String = pparent.Replace(".", "_")
                 Controls_Pages(cc, 2) = temp_parent
                 Controls_Pages(cc, 3) = pprops
 
