@@ -137,7 +137,7 @@ Partial Public Class Form3
 
     End Sub
 
-    Private Sub Button2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
 
         cnv_pathds = Directory.GetCurrentDirectory()
         Me.OpenFileDialog1.Title = "Choose the screen file"
@@ -321,10 +321,6 @@ Partial Public Class Form3
                                                  FileMode.Create, FileAccess.Write))
         myfile_Error.Write(mes)
         myfile_Error.Close()
-    End Sub
-
-    Private Sub TextBox3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-
     End Sub
 
     Private Sub Panel2_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel2.Paint
